@@ -27,7 +27,7 @@ Partial Public Class MainForm
             For Each line In lines
                 ' The split limit of 2 keeps later semicolons inside the clause: "DX;A=1;B" gives
                 ' the name "DX" and the clause "A=1;B". Lines without a semicolon are skipped.
-                Dim parts = line.Split(";"c, 2)
+                Dim parts = line.Split({";"c}, 2)
                 If parts.Length >= 2 Then
                     Dim filterName As String = parts(0).Trim
                     Dim sqlWhere As String = parts(1).Trim
@@ -56,7 +56,7 @@ Partial Public Class MainForm
                     OrderBy(Function(l) l.Split(";"c)(0).Trim.ToUpperInvariant)
 
             For Each line In lines
-                Dim parts = line.Split(";"c, 2)
+                Dim parts = line.Split({";"c}, 2)
                 If parts.Length >= 2 Then
                     Dim filterName As String = parts(0).Trim
 

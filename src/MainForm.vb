@@ -81,6 +81,17 @@ Partial Public Class MainForm
 
     End Sub
 
+    ''' <summary>
+    ''' Checked, the grid takes new, edited and deleted rows; unchecked, it is read-only.
+    ''' </summary>
+    Public Sub Enable_Disable_QSOs_Entry()
+        Dim activo As Boolean = CheckBox_add_QSOs.Checked
+        DataGridLog.ReadOnly = Not activo
+        DataGridLog.AllowUserToAddRows = activo
+        DataGridLog.AllowUserToDeleteRows = activo
+        If DataGridLog.Columns.Contains("F") Then DataGridLog.Columns("F").ReadOnly = True
+    End Sub
+
     Private Sub Button_OpenLog_Click(sender As Object, e As EventArgs)
         AbrirCSVEnGrid(DataGridLog, "")
         DataGridLog.Columns(0).DefaultCellStyle.Format = "YYYY/MM/DD HH:MM"
