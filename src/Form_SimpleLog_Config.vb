@@ -232,14 +232,14 @@ Public Class Form_SimpleLog_Config
                 Select Case resp
                     Case DialogResult.Yes
                         TextBox_WSJT_CB_Folder.Text = rutaSeleccionada               ' Acepta ruta
-                        AppSettings.WSJTPath = IO.Path.GetDirectoryName(rutaSeleccionada)
+                        AppSettings.WSJTPath = rutaSeleccionada
 
                         ' YES imports every QSO already in the file into the main form's grid now.
                         ImportarWSJT(MainForm.DataGridLog, rutaSeleccionada, SimpleLogCodeModule.WSJTImportMode.Manual)
 
                     Case DialogResult.No
                         TextBox_WSJT_CB_Folder.Text = rutaSeleccionada               ' Acepta ruta
-                        AppSettings.WSJTPath = IO.Path.GetDirectoryName(rutaSeleccionada)
+                        AppSettings.WSJTPath = rutaSeleccionada
                         ' The message below promises that only QSOs added later will be imported;
                         ' that rests on the time stored here.
                         AppSettings.WSJTLastQSODateTime = SimpleLogCodeModule.GetLastWSJTDateTime(rutaSeleccionada)

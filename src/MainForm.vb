@@ -267,7 +267,7 @@ Partial Public Class MainForm
         If AppSettings.DefaultLogToOpen <> "" Then
             AbrirDefaultCSVEnGrid(DataGridLog)
         End If
-        If AppSettings.WSJTPath <> "" Then
+        If AppSettings.WSJTPath <> "" AndAlso AppSettings.WSJTAutoImportOnStartup Then
             ' A missing file only shows a warning and skips the import for this run. The
             ' configured path is left unchanged.
             If File.Exists(AppSettings.WSJTPath) Then
