@@ -678,8 +678,9 @@ Partial Public Class MainForm
             Dim filtersPath = Path.Combine(Application.StartupPath, "UserFilters.txt")
             If Not File.Exists(filtersPath) Then Exit Sub
 
-            ' Every line that exactly matches the filter text is removed, including duplicates.
-            Dim lines = File.ReadAllLines(filtersPath).Where(Function(x) x <> filtro)
+            ' The Tag holds the filter's name: every line saved under that name is removed, including
+            ' duplicates.
+            Dim lines = File.ReadAllLines(filtersPath).Where(Function(x) x.Split(";"c)(0).Trim <> filtro)
             File.WriteAllLines(filtersPath, lines, System.Text.Encoding.UTF8)
 
         Catch ex As Exception
