@@ -41,7 +41,7 @@ Partial Public Class MainForm
 
             ' --------------- BANDERA -------------------------
             Dim rutaFLAGD As String = fila.Cells("DIV").Value?.ToString() & ".png"
-            Dim rutaFLAGC As String = Application.StartupPath & "Flags\"
+            Dim rutaFLAGC As String = _flagFolder
             CargarImagen(PictureBox_Flag, rutaFLAGC, rutaFLAGD)
 
             ' ---------------- DIVISION ----------------
