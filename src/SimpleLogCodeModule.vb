@@ -336,7 +336,7 @@ Public Module SimpleLogCodeModule
 
     Public Sub IrAlUltimoRegistro(dgv As DataGridView)
         Dim ultima As Integer = dgv.Rows.Count - If(dgv.AllowUserToAddRows, 2, 1)
-        Dim columna = dgv.Columns.GetFirstColumn(DataGridViewElementStates.Visible)
+        Dim columna = dgv.Columns.Cast(Of DataGridViewColumn)().FirstOrDefault(Function(c) c.Visible)
         If ultima < 0 OrElse columna Is Nothing Then Exit Sub
 
         dgv.ClearSelection()

@@ -67,6 +67,8 @@ Public Module Programa
             If File.Exists(ruta) Then File.Delete(ruta)
             If Directory.Exists(ruta) Then Directory.Delete(ruta, True)
         Next
+        ' Mono's file dialog reopens the last folder it showed, which may be this one.
+        Directory.CreateDirectory(Path.Combine(Carpeta, "Logs"))
     End Sub
 
     Public Sub Responder(ParamArray acciones As Action(Of Form)())
@@ -89,7 +91,10 @@ Public Module Programa
             Inesperados.Add(dialogo.Text)
             dialogo.DialogResult = DialogResult.Cancel
         Else
-            Respuestas.Dequeue()(dialogo)
+            ' Answered from the message loop, not from the tick, so that a dialog the answer opens
+            ' is seen by a later tick.
+            Dim accion = Respuestas.Dequeue()
+            dialogo.BeginInvoke(Sub() accion(dialogo))
         End If
     End Sub
 
