@@ -128,8 +128,8 @@ Public Module Programa
     ''' <summary>
     ''' Calls one of the form's own event handlers, as the event would.
     ''' </summary>
-    Public Sub Disparar(formulario As Form, manejador As String, e As EventArgs)
-        formulario.GetType().GetMethod(manejador, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(formulario, {formulario, e})
+    Public Sub Disparar(formulario As Form, manejador As String, emisor As Object, e As EventArgs)
+        formulario.GetType().GetMethod(manejador, BindingFlags.Instance Or BindingFlags.NonPublic Or BindingFlags.Public).Invoke(formulario, {emisor, e})
     End Sub
 
     ''' <summary>
