@@ -358,6 +358,13 @@ Partial Public Class MainForm
             e.Cancel = True
         End If
 
+    End Sub
+
+    ''' <summary>
+    ''' Runs once per row the grid has removed, so the statistics no longer count it.
+    ''' </summary>
+    Private Sub DataGridLog_UserDeletedRow(sender As Object, e As DataGridViewRowEventArgs) Handles DataGridLog.UserDeletedRow
+
         ' Recalculate DIV statistics from the DataTable.
         ' Respect Loading_log: do not refresh during bulk load.
         If Not Loading_log Then
