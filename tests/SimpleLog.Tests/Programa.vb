@@ -120,6 +120,12 @@ Public Module Programa
     ''' </summary>
     Public Function Archivo(ruta As String) As Action(Of Form)
         Return Sub(f)
+                   ' Mono's dialog draws thumbnails of a folder's images on a thread that a closing
+                   ' dialog waits for; they are let finish first.
+                   For i = 1 To 20
+                       Application.DoEvents()
+                       Threading.Thread.Sleep(25)
+                   Next
                    f.Controls.OfType(Of ComboBox)().First(Function(c) c.DropDownStyle = ComboBoxStyle.DropDown).Text = ruta
                    f.Controls.OfType(Of Button)().First(Function(b) b.Text = "Open" OrElse b.Text = "Save").PerformClick()
                End Sub
