@@ -41,9 +41,9 @@ Public Class Form_Stats_Awards
 
     Private Sub DataGrid_Award_Details_CellFormatting(sender As Object, e As DataGridViewCellFormattingEventArgs) Handles DataGrid_Award_Details.CellFormatting
 
-        ' Header cells arrive with a negative index. Every other row needs WKD and CNF columns, or
-        ' the lookup throws.
-        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
+        ' Header cells arrive with a negative index. While a new table is bound, Mono's grid formats
+        ' rows before it has made the CNF column, so such a row is left to the next paint.
+        If e.RowIndex < 0 OrElse e.ColumnIndex < 0 OrElse Not DataGrid_Award_Details.Columns.Contains("CNF") Then Exit Sub
 
         Dim row = DataGrid_Award_Details.Rows(e.RowIndex)
 
