@@ -1,7 +1,7 @@
 Imports System.IO
 Imports System.Reflection
 
-<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+<Assembly: CollectionBehavior(DisableTestParallelization:=True, MaxParallelThreads:=1)>
 
 ''' <summary>
 ''' Starts the program's own MainForm as its start does, in the program folder (Application.StartupPath,
