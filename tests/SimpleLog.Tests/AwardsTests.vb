@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Issue 7: the Awards window's division and IOTA statistics from the open log.
 ''' </summary>
+<Collection("Programa")>
 Public Class AwardsTests
     Implements IDisposable
 

@@ -3,6 +3,7 @@ Imports System.IO
 ''' <summary>
 ''' Issue 3: open, create, save, backups, save as, export, close and exit, from the main window.
 ''' </summary>
+<Collection("Programa")>
 Public Class LogFileTests
     Implements IDisposable
 

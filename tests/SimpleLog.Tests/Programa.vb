@@ -67,8 +67,10 @@ Public Module Programa
             If File.Exists(ruta) Then File.Delete(ruta)
             If Directory.Exists(ruta) Then Directory.Delete(ruta, True)
         Next
-        ' Mono's file dialog reopens the last folder it showed, which may be this one.
+        ' Mono's file dialog reopens the last folder it showed, which may be this one, or else
+        ' the desktop folder; a missing one stops it with a message.
         Directory.CreateDirectory(Path.Combine(Carpeta, "Logs"))
+        Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.Desktop))
     End Sub
 
     Public Sub Responder(ParamArray acciones As Action(Of Form)())
@@ -169,3 +171,20 @@ Public Module Programa
     End Function
 
 End Module
+
+''' <summary>
+''' Every test class shares the program folder; the last one out leaves it as it found it.
+''' </summary>
+<CollectionDefinition("Programa")>
+Public Class ColeccionPrograma
+    Implements ICollectionFixture(Of CarpetaLimpia)
+End Class
+
+Public Class CarpetaLimpia
+    Implements IDisposable
+
+    Public Sub Dispose() Implements IDisposable.Dispose
+        Limpiar()
+        IO.Directory.Delete(IO.Path.Combine(Carpeta, "Logs"), True)
+    End Sub
+End Class

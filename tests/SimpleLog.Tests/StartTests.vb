@@ -1,6 +1,7 @@
 ''' <summary>
 ''' Issue 2: the start, the reference data, the settings and the About window.
 ''' </summary>
+<Collection("Programa")>
 Public Class StartTests
 
     <Fact>
