@@ -437,8 +437,15 @@ Public Module SimpleLogCodeModule
         End If
 
         Dim condicion As String = CondicionFiltro(dt.Columns(columna).ColumnName, valor.Trim)
-        CurrentFilter = If(CurrentFilter = "", condicion, "(" & CurrentFilter & ") AND " & condicion)
-        dt.DefaultView.RowFilter = CurrentFilter
+        AplicarFiltro(dt, If(CurrentFilter = "", condicion, "(" & CurrentFilter & ") AND " & condicion))
+    End Sub
+
+    ''' <summary>
+    ''' Makes the filter the one in force and shows the records it leaves.
+    ''' </summary>
+    Private Sub AplicarFiltro(dt As DataTable, filtro As String)
+        CurrentFilter = filtro
+        dt.DefaultView.RowFilter = filtro
         MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", dt.DefaultView.Count, CurrentFilter), Nothing)
     End Sub
 
@@ -488,10 +495,7 @@ Public Module SimpleLogCodeModule
             Dim item As New ToolStripMenuItem(partes(0).Trim)
             AddHandler item.Click, Sub()
                                        Dim dt = TryCast(dgv.DataSource, DataTable)
-                                       If dt Is Nothing Then Exit Sub
-                                       CurrentFilter = filtro
-                                       dt.DefaultView.RowFilter = filtro
-                                       MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", dt.DefaultView.Count, CurrentFilter), Nothing)
+                                       If dt IsNot Nothing Then AplicarFiltro(dt, filtro)
                                    End Sub
             menuQSL.DropDownItems.Add(item)
         Next
@@ -680,7 +684,10 @@ Public Module SimpleLogCodeModule
     ''' The date-time of the file's last QSO as yyyy-MM-dd HH:mm:ss, or "" with none.
     ''' </summary>
     Public Function GetLastWSJTDateTime(ruta As String) As String
-        Dim qsos = LeerQSOsWSJT(ruta)
+        Return UltimaFechaWSJT(LeerQSOsWSJT(ruta))
+    End Function
+
+    Private Function UltimaFechaWSJT(qsos As List(Of (Fecha As Date, Campos As String()))) As String
         If qsos.Count = 0 Then Return ""
         Return qsos.Max(Function(q) q.Fecha).ToString("yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture)
     End Function
@@ -702,7 +709,8 @@ Public Module SimpleLogCodeModule
                 Date.TryParseExact(AppSettings.WSJTLastQSODateTime, "yyyy-MM-dd HH:mm:ss", CultureInfo.InvariantCulture, DateTimeStyles.None, desde)
             End If
 
-            Dim nuevos = LeerQSOsWSJT(ruta).Where(Function(q) q.Fecha > desde).ToList()
+            Dim qsos = LeerQSOsWSJT(ruta)
+            Dim nuevos = qsos.Where(Function(q) q.Fecha > desde).ToList()
             For Each qso In nuevos
                 Dim c = qso.Campos
                 Dim campos As New Dictionary(Of String, String) From {
@@ -715,7 +723,7 @@ Public Module SimpleLogCodeModule
                 AñadirQSO(dt, campos)
             Next
 
-            Dim ultima As String = GetLastWSJTDateTime(ruta)
+            Dim ultima As String = UltimaFechaWSJT(qsos)
             If ultima <> "" Then AppSettings.WSJTLastQSODateTime = ultima
             AppSettings.WSJTLastFileSize = tamaño
             GuardarUserSettings()
