@@ -188,8 +188,9 @@ Partial Public Class MainForm
 
             ToolStripMenuItem_DeleteCustomColumn = New ToolStripMenuItem("Delete Custom Column")
             ' The delete list is filled on opening so it always matches the columns of the table
-            ' loaded at that moment.
+            ' loaded at that moment. It is filled once here too: a menu item with no items never opens.
             AddHandler ToolStripMenuItem_DeleteCustomColumn.DropDownOpening, AddressOf DeleteCustomColumn_DropDownOpening
+            ReconstruirMenuEliminarColumnasUsuario()
 
             ToolStripMenuItem_CustomColumns.DropDownItems.Add(ToolStripMenuItem_CreateCustomColumn)
             ToolStripMenuItem_CustomColumns.DropDownItems.Add(New ToolStripSeparator())

@@ -120,6 +120,8 @@ Public Class FilterTests
         Dim columnas = CType(principal.SettingsToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Last(), ToolStripMenuItem)
         Dim crear = columnas.DropDownItems(0)
         Dim borrar = CType(columnas.DropDownItems(2), ToolStripMenuItem)
+        ' Built at the start, before any log: a submenu with no entry would never open.
+        Assert.Equal({"No log loaded"}, borrar.DropDownItems.Cast(Of ToolStripItem)().Select(Function(i) i.Text).ToArray())
 
         Responder(Texto("bad-name"), Boton(DialogResult.OK))
         crear.PerformClick()
