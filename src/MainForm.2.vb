@@ -700,6 +700,7 @@ Partial Public Class MainForm
 
                 Dim division As Integer = 0
                 Integer.TryParse(If(fila.Cells("DIV").Value, "").ToString(), division)
+                celda.Value = QSLStatusCalculate(If(fila.Cells("QSL").Value, "").ToString(), If(fila.Cells("QSL TX DATE").Value, "").ToString(), If(fila.Cells("QSL RX DATE").Value, "").ToString(), division)
 
             End If
 

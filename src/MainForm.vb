@@ -227,10 +227,10 @@ Partial Public Class MainForm
             End If
 
             ' Empty cells become "" and a DIV that does not parse leaves divNumberQSL at 0 before
-            ' the status is recalculated.
+            ' the status is recalculated. The date being edited is still only in newValue.
             Dim qslCell As String = If(rowEditing.Cells("QSL").Value, "").ToString().Trim()
-            Dim qslTxCell As String = If(rowEditing.Cells("QSL TX DATE").Value, "").ToString().Trim()
-            Dim qslRxCell As String = If(rowEditing.Cells("QSL RX DATE").Value, "").ToString().Trim()
+            Dim qslTxCell As String = If(DataGridLog.Columns(e.ColumnIndex).Name = "QSL TX DATE", newValue, If(rowEditing.Cells("QSL TX DATE").Value, "").ToString()).Trim()
+            Dim qslRxCell As String = If(DataGridLog.Columns(e.ColumnIndex).Name = "QSL RX DATE", newValue, If(rowEditing.Cells("QSL RX DATE").Value, "").ToString()).Trim()
             Dim divNumberQSL As Integer = 0
             Integer.TryParse(rowEditing.Cells("DIV").Value?.ToString(), divNumberQSL)
             rowEditing.Cells("QSL STATUS").Value = QSLStatusCalculate(qslCell, qslTxCell, qslRxCell, divNumberQSL)

@@ -60,7 +60,7 @@ Public Class QSOEntryTests
         Dim fila = Escribir(2, "QRZ", "714XY1")
         Dim esperado As New Dictionary(Of String, String) From {
             {"MY CALL", "30ZZ999"}, {"QRG", "27555"}, {"MODE", "USB"}, {"RStx", "59"}, {"RSrx", "57"}, {"QSL", "YES"},
-            {"QSL TYPE", "PAPER"}, {"MY QTH", "Barcelona"}, {"GRID", "JN11"}, {"VALID", "YES"}, {"DIV", "714"},
+            {"QSL TYPE", "PAPER"}, {"QSL STATUS", "TO SEND"}, {"MY QTH", "Barcelona"}, {"GRID", "JN11"}, {"VALID", "YES"}, {"DIV", "714"},
             {"DIVISION", "Catalonia"}, {"COUNTRY (POSTAL)", "Catalonia"}, {"CONT", "EU"}, {"NAME", "Pere"}}
         Assert.Equal(esperado, esperado.ToDictionary(Function(p) p.Key, Function(p) Celda(fila, p.Key)))
         Assert.Matches("^\d{4}/\d{2}/\d{2} \d{2}:\d{2}$", Celda(fila, "DATE-TIME"))
@@ -98,6 +98,20 @@ Public Class QSOEntryTests
         Assert.Equal("TO SEND", QSLStatusCalculate("yes", "", "", 714))
         Assert.Equal("PENDING", QSLStatusCalculate("YES", Date.Today.AddMonths(-11).ToString("yyyy/MM/dd"), "", 714))
         Assert.Equal("OVERDUE", QSLStatusCalculate("YES", Date.Today.AddMonths(-13).ToString("yyyy/MM/dd"), "", 714))
+    End Sub
+
+    <Fact>
+    Public Sub QSLStatus_FollowsTheDatesAsTheyAreTypedAndTheStatsCountTheConfirmation()
+        Escribir(0, "QSL TX DATE", Date.Today.AddMonths(-13).ToString("yyyy/MM/dd"))
+        Assert.Equal("OVERDUE", Celda(0, "QSL STATUS"))
+        Escribir(0, "QSL TX DATE", Date.Today.AddMonths(-1).ToString("yyyy/MM/dd"))
+        Assert.Equal("PENDING", Celda(0, "QSL STATUS"))
+        Escribir(0, "QSL RX DATE", Date.Today.ToString("yyyy/MM/dd"))
+        Assert.Equal("CONFIRMED", Celda(0, "QSL STATUS"))
+
+        ' Windows raises RowValidated on leaving the row; Mono's grid does not, so it is raised here.
+        Disparar(principal, "DataGridLog_RowValidated", grid, New DataGridViewCellEventArgs(0, 0))
+        Assert.Equal("Divisions worked: 2  confirmed: 1  (of 7)", principal.Label_stats.Text)
     End Sub
 
     <Fact>
