@@ -132,10 +132,11 @@ Public Class Form_SimpleLog_Config
         TextBox_QSLImagesFolder.Text = AppSettings.DefaultQSLsFolder
         TextBox_WSJT_CB_Folder.Text = AppSettings.WSJTPath
         CheckBox_AutoImport_QSO_WSJT_CB_Start.Checked = AppSettings.WSJTAutoImportOnStartup
-        ' Backups stay unchecked when no folder is stored, whatever EnableBackups says.
+        ' Backups stay unchecked when no folder is stored, whatever EnableBackups says. The folder
+        ' comes first, so that ticking the box finds it and shows no warning.
         If AppSettings.BackupFolder <> "" Then
-            CheckBox_Backup.Checked = AppSettings.EnableBackups
             TextBox_backup_folder.Text = AppSettings.BackupFolder
+            CheckBox_Backup.Checked = AppSettings.EnableBackups
         Else
             CheckBox_Backup.Checked = False
         End If
@@ -324,7 +325,7 @@ Public Class Form_SimpleLog_Config
     End Sub
 
     Private Sub CheckBox_Backup_CheckedChanged(sender As Object, e As EventArgs) Handles CheckBox_Backup.CheckedChanged
-        If Not CheckBox_Backup.Checked And TextBox_backup_folder.Text = "" Then
+        If CheckBox_Backup.Checked And TextBox_backup_folder.Text = "" Then
             MessageBox.Show("Please select a backup folder first.", "Backup Folder Required", MessageBoxButtons.OK, MessageBoxIcon.Warning)
         End If
     End Sub

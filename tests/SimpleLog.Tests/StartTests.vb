@@ -13,20 +13,28 @@ Public Class StartTests
             Assert.Equal("AS", BuscarDivisionPorNumero(302).Continent)
             Assert.Equal("Madeira", BuscarIOTAPorCodigo("af-014").IOTA_NAME)
 
-            ' Settings > General: a changed call sign is saved...
+            ' Settings > General: ticking backups with no folder warns, unticking does not...
             Dim ajustes = Global.SimpleLog.My.MyProject.Forms.Form_SimpleLog_Config
             ajustes.Show()
+            Responder(Boton(DialogResult.OK))
+            ajustes.CheckBox_Backup.Checked = True
+            Assert.Equal({"Backup Folder Required"}, Vistos)
+            ajustes.CheckBox_Backup.Checked = False
+            ajustes.TextBox_backup_folder.Text = CarpetaTemporal()
+            ajustes.CheckBox_Backup.Checked = True
+            ' ...and a changed call sign and the backups are saved...
             ajustes.TextBox_YourCall.Text = "14AT101"
             ajustes.TextBox_QRG.Text = "27555"
             ajustes.Button_Save_and_Close.PerformClick()
             Cerrar(principal)
 
-            ' ...and shown again after a restart.
+            ' ...and shown again after a restart, with no warning.
             principal = Arrancar()
             Assert.Equal("14AT101", AppSettings.MyCall)
             ajustes = Global.SimpleLog.My.MyProject.Forms.Form_SimpleLog_Config
             ajustes.Show()
             Assert.Equal("14AT101", ajustes.TextBox_YourCall.Text)
+            Assert.True(ajustes.CheckBox_Backup.Checked)
             ajustes.Close()
             ComprobarRespondido()
         Finally
