@@ -378,10 +378,12 @@ Partial Public Class MainForm
 
     End Sub
     ''' <summary>
-    ''' Releasing Delete ends the deletion, so the next deletion asks again.
+    ''' Releasing Delete ends the deletion, and pressing it starts a new one, so the next deletion
+    ''' asks again. The press is needed too: a key released while the question is shown reaches the
+    ''' message box, not the grid.
     ''' </summary>
-    Private Sub DataGridLog_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGridLog.KeyUp
-        ' reset flags when the key is released and deletion is no longer possible
+    Private Sub DataGridLog_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGridLog.KeyUp, DataGridLog.KeyDown
+        ' reset flags when the key is pressed or released, before or after a deletion
         If e.KeyCode = Keys.Delete Then
             deleteConfirmInProgress = False
             deleteConfirmed = False

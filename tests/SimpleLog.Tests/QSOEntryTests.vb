@@ -140,7 +140,11 @@ Public Class QSOEntryTests
         Responder(Boton(DialogResult.No))
         Disparar(principal, "DataGridLog_UserDeletingRow", grid, pregunta)
         Assert.True(pregunta.Cancel)
-        Disparar(principal, "DataGridLog_KeyUp", grid, New KeyEventArgs(Keys.Delete))
+        ' Delete was released while the question was shown, so the grid saw no key up; the next
+        ' press of Delete starts a new deletion. No row is selected: Mono's grid would delete it
+        ' without its events.
+        grid.ClearSelection()
+        grid.GetType().GetMethod("OnKeyDown", Reflection.BindingFlags.Instance Or Reflection.BindingFlags.NonPublic).Invoke(grid, {New KeyEventArgs(Keys.Delete)})
 
         pregunta = New DataGridViewRowCancelEventArgs(fila)
         Responder(Boton(DialogResult.Yes))
