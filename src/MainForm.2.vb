@@ -370,7 +370,9 @@ Partial Public Class MainForm
                 ' ================================
                 ' Imagen NO desde carpeta operativa
                 ' ================================
-                If Not rutaSeleccionada.StartsWith(carpeta, StringComparison.OrdinalIgnoreCase) Then
+                ' Only a file directly in the QSL folder stays where it is; one from a subfolder, or
+                ' from a folder whose name only starts the same, is copied or moved into it.
+                If Not String.Equals(Path.GetDirectoryName(rutaSeleccionada), carpeta.TrimEnd("\"c, "/"c), StringComparison.OrdinalIgnoreCase) Then
 
                     Dim respuesta As String = PreguntarAccionImagenQSL(rutaSeleccionada)
 
@@ -396,7 +398,7 @@ Partial Public Class MainForm
 
                 Else
 
-                    ' A file already inside the QSL folder is stored as a bare file name. RowEnter
+                    ' A file directly in the QSL folder is stored as a bare file name. RowEnter
                     ' and the image double-click handlers rebuild the full path by combining it
                     ' with DefaultQSLsFolder.
                     nuevoValor = Path.GetFileName(rutaSeleccionada)

@@ -177,6 +177,14 @@ Public Class QSOEntryTests
         Disparar(principal, "DataGridLog_CellDoubleClick", grid, New DataGridViewCellEventArgs(grid.Columns("QSL BACK").Index, 0))
         Assert.Equal("back.png", Celda(0, "QSL BACK"))
         Assert.NotNull(principal.QSL_Rear_Image.Image)
+
+        ' A card in a subfolder of the QSL folder is outside it: it is copied in, as from elsewhere.
+        Dim subcarpeta = Directory.CreateDirectory(Path.Combine(tarjetas, "old")).FullName
+        File.Copy(carta, Path.Combine(subcarpeta, "back.png"))
+        Responder(Archivo(Path.Combine(subcarpeta, "back.png")), Boton(DialogResult.Yes))
+        Disparar(principal, "DataGridLog_CellDoubleClick", grid, New DataGridViewCellEventArgs(grid.Columns("QSL BACK").Index, 0))
+        Assert.Equal("714XY1_20240501_1000_Rear.png", Celda(0, "QSL BACK"))
+        Assert.True(File.Exists(Path.Combine(tarjetas, Celda(0, "QSL BACK"))))
         ComprobarRespondido()
     End Sub
 
