@@ -16,7 +16,8 @@ Partial Public Class MainForm
 
             Dim filePath As String = System.IO.Path.Combine(Application.StartupPath, "UserFilters.txt")
 
-            If Not System.IO.File.Exists(filePath) Then Exit Sub
+            ' Exit Try, not Exit Sub: the delete submenu below must still be cleared.
+            If Not System.IO.File.Exists(filePath) Then Exit Try
 
             ' Blank lines are dropped, and names sort case-insensitively with invariant rules, so
             ' the menu order is the same on every culture.
