@@ -848,7 +848,9 @@ Partial Public Class MainForm
         If e.RowIndex = dgv.Rows.Count - 1 Then
             ' Área debajo de la última fila
             Dim bounds As New Rectangle(0, e.RowBounds.Bottom, dgv.Width, dgv.Height - e.RowBounds.Bottom)
-            e.Graphics.FillRectangle(New SolidBrush(Color.FromArgb(240, 240, 240)), bounds)
+            Using brocha As New SolidBrush(Color.FromArgb(240, 240, 240))
+                e.Graphics.FillRectangle(brocha, bounds)
+            End Using
         End If
 
 
