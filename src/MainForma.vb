@@ -668,7 +668,7 @@ Partial Public Class MainForm
             CurrentFilter = filtro
             dt.DefaultView.RowFilter = filtro
 
-            MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", DataGridLog.RowCount, CurrentFilter), Nothing)
+            MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", dt.DefaultView.Count, CurrentFilter), Nothing)
 
         Catch ex As Exception
             MessageBox.Show("Cannot apply filter: " & ex.Message, "Saved Filters", MessageBoxButtons.OK, MessageBoxIcon.Warning)

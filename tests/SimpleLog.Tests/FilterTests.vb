@@ -91,8 +91,11 @@ Public Class FilterTests
         AbrirCSVEnGrid(nuevo.DataGridLog, rutaLog)
         nuevo.FilterToolStripMenuItem.ShowDropDown()
         nuevo.FilterToolStripMenuItem.HideDropDown()
+        ' With QSO entry on, the grid's new row is no QSO and is not counted.
+        nuevo.CheckBox_add_QSOs.Checked = True
         nuevo.SavedFiltersToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
         Assert.Equal({"714CT01", "13AT01", "1XX01"}, Tabla(nuevo).DefaultView.Cast(Of DataRowView)().Select(Function(v) CStr(v("QRZ"))).ToArray())
+        Assert.StartsWith("3 QSOs loaded", nuevo.Status_text.Text)
 
         Responder(Boton(DialogResult.Yes))
         nuevo.DeleteFiltersToolStripMenuItem.DropDownItems.Cast(Of ToolStripItem)().Last().PerformClick()
