@@ -414,7 +414,7 @@ Public Module SimpleLogCodeModule
         Dim condicion As String
         If valor.Length > 2 AndAlso valor.StartsWith("*") AndAlso valor.EndsWith("*") Then
             ' Wildcard characters inside the text are matched literally.
-            Dim texto As String = String.Concat(valor.Substring(1, valor.Length - 2).Select(Function(c) If("[]*%".Contains(c), "[" & c & "]", c.ToString())))
+            Dim texto As String = EscaparComodinesLike(valor.Substring(1, valor.Length - 2))
             condicion = String.Format("{0} LIKE '*{1}*'", col, texto.Replace("'", "''"))
         Else
             condicion = String.Format("{0} = '{1}'", col, valor.Replace("'", "''"))
@@ -422,6 +422,13 @@ Public Module SimpleLogCodeModule
 
         If negado Then Return String.Format("({0} IS NULL OR NOT ({1}))", col, condicion)
         Return condicion
+    End Function
+
+    ''' <summary>
+    ''' LIKE reads [, ], * and % as pattern characters; in brackets each stands for itself.
+    ''' </summary>
+    Public Function EscaparComodinesLike(texto As String) As String
+        Return Regex.Replace(texto, "[\[\]*%]", "[$0]")
     End Function
 
     ''' <summary>

@@ -959,8 +959,8 @@ Module Stats_Awards
             ' Single quotes are doubled to stay inside the RowFilter string literal, so AB'C
             ' becomes AB''C.
             texto = texto.Replace("'", "''")
-            ' LIKE reads [, ], * and % as pattern characters; in brackets each stands for itself.
-            texto = Text.RegularExpressions.Regex.Replace(texto, "[\[\]*%]", "[$0]")
+            ' Wildcard characters are matched literally.
+            texto = EscaparComodinesLike(texto)
 
             If texto = "" Then
                 dt.DefaultView.RowFilter = ""
