@@ -665,10 +665,7 @@ Partial Public Class MainForm
             Dim dt = TryCast(DataGridLog.DataSource, DataTable)
             If dt Is Nothing Then Exit Sub
 
-            CurrentFilter = filtro
-            dt.DefaultView.RowFilter = filtro
-
-            MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", dt.DefaultView.Count, CurrentFilter), Nothing)
+            AplicarFiltro(dt, filtro)
 
         Catch ex As Exception
             MessageBox.Show("Cannot apply filter: " & ex.Message, "Saved Filters", MessageBoxButtons.OK, MessageBoxIcon.Warning)

@@ -450,7 +450,7 @@ Public Module SimpleLogCodeModule
     ''' <summary>
     ''' Makes the filter the one in force and shows the records it leaves.
     ''' </summary>
-    Private Sub AplicarFiltro(dt As DataTable, filtro As String)
+    Public Sub AplicarFiltro(dt As DataTable, filtro As String)
         CurrentFilter = filtro
         dt.DefaultView.RowFilter = filtro
         MostrarEstado(String.Format("{0} QSOs loaded (Filter: {1})", dt.DefaultView.Count, CurrentFilter), Nothing)
