@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 7: the Awards window's division and IOTA statistics from the open log.
+''' The Awards window's division and IOTA statistics from the open log.
 ''' </summary>
 <Collection("Programa")>
 Public Class AwardsTests

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Issue 4: filters, saved filters, the QSL Management menu and custom columns.
+''' Filters, saved filters, the QSL Management menu and custom columns.
 ''' </summary>
 <Collection("Programa")>
 Public Class FilterTests

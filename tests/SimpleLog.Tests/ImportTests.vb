@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Issue 6: WSJT-CB, ATLogger, 11dx.net and yaLog QSOs join the open log.
+''' WSJT-CB, ATLogger, 11dx.net and yaLog QSOs join the open log.
 ''' </summary>
 <Collection("Programa")>
 Public Class ImportTests

@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Issue 3: open, create, save, backups, save as, export, close and exit, from the main window.
+''' Open, create, save, backups, save as, export, close and exit, from the main window.
 ''' </summary>
 <Collection("Programa")>
 Public Class LogFileTests

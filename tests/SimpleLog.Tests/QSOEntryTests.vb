@@ -1,7 +1,7 @@
 Imports System.IO
 
 ''' <summary>
-''' Issue 5: QSO entry, QSL status and QSL card images in the grid.
+''' QSO entry, QSL status and QSL card images in the grid.
 ''' </summary>
 <Collection("Programa")>
 Public Class QSOEntryTests

@@ -1,5 +1,5 @@
 ''' <summary>
-''' Issue 2: the start, the reference data, the settings and the About window.
+''' The start, the reference data, the settings and the About window.
 ''' </summary>
 <Collection("Programa")>
 Public Class StartTests
