@@ -408,14 +408,14 @@ Partial Public Class MainForm
     Private Function NormalizarNombreColumnaUsuario(nombre As String) As String
 
         ' Null is treated as empty. An empty result gets no prefix, so the validation rejects it.
-        Dim subpos As String = If(nombre, "").Trim().ToUpperInvariant()
-        subpos = subpos.Replace(" ", "_")
+        Dim normalizado As String = If(nombre, "").Trim().ToUpperInvariant()
+        normalizado = normalizado.Replace(" ", "_")
 
-        If subpos <> "" AndAlso Not subpos.StartsWith("USR_") Then
-            subpos = "USR_" & subpos
+        If normalizado <> "" AndAlso Not normalizado.StartsWith("USR_") Then
+            normalizado = "USR_" & normalizado
         End If
 
-        Return subpos
+        Return normalizado
 
     End Function
     Private Function EsNombreColumnaUsuarioValido(nombre As String) As Boolean

@@ -203,7 +203,7 @@ Partial Public Class MainForm
     ' ---------------------------------------------------------
     ' Construye un filtro usando el valor de la celda con clic derecho
     ' ---------------------------------------------------------
-    Private Sub dgv_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridLog.CellMouseDown
+    Private Sub DataGridLog_CellMouseDown(sender As Object, e As DataGridViewCellMouseEventArgs) Handles DataGridLog.CellMouseDown
         Try
 
             ' No hacer nada si se hizo click en encabezado
@@ -822,15 +822,15 @@ Partial Public Class MainForm
     ' ---------------------------------------------------------
     Private Sub MainForm_Resize(sender As Object, e As EventArgs) Handles Me.Resize
 
-        ' Example: ClientSize.Height 700, GroupBox 200, StatusStrip 22 (altotitulo 32) and Menu 24
+        ' Example: ClientSize.Height 700, GroupBox 200, StatusStrip 22 (altoBarraEstado 32) and Menu 24
         ' give a grid height of 700-200-32-24-10 = 434 and a GroupBox top of 468.
-        Dim altotitulo As Integer = StatusStrip1.Height + 10
+        Dim altoBarraEstado As Integer = StatusStrip1.Height + 10
 
         ' Ajustar DataGridLog para que ocupe el espacio disponible hasta el StatusStrip
-        DataGridLog.Height = Me.ClientSize.Height - GroupBox_QSL.Height - altotitulo - Menu_General.Height - 10
+        DataGridLog.Height = Me.ClientSize.Height - GroupBox_QSL.Height - altoBarraEstado - Menu_General.Height - 10
 
         ' Ubicar GroupBox_QSL en el espacio inferior
-        GroupBox_QSL.Top = Me.ClientSize.Height - GroupBox_QSL.Height - altotitulo
+        GroupBox_QSL.Top = Me.ClientSize.Height - GroupBox_QSL.Height - altoBarraEstado
         GroupBox_QSL.Left = 10
 
         'Rutina para dejar el registro activo

@@ -323,8 +323,8 @@ Partial Public Class MainForm
     ''' </summary>
     Private Sub DataGridLog_UserDeletingRow(sender As Object, e As DataGridViewRowCancelEventArgs) Handles DataGridLog.UserDeletingRow
 
-        Dim rawSender = CType(sender, DataGridView)
-        If rawSender Is Nothing Then Exit Sub
+        Dim senderGrid = CType(sender, DataGridView)
+        If senderGrid Is Nothing Then Exit Sub
 
         If deleteConfirmInProgress Then
             ' already handling the deletion: cancel unless confirmed
@@ -338,7 +338,7 @@ Partial Public Class MainForm
         deleteConfirmInProgress = True
 
         ' count the selected records
-        Dim counter = rawSender.SelectedRows.Count
+        Dim counter = senderGrid.SelectedRows.Count
         ' With no selected rows a single row is being deleted, so the message still counts one.
         If counter = 0 Then
             counter = 1
@@ -382,7 +382,7 @@ Partial Public Class MainForm
     ''' asks again. The press is needed too: a key released while the question is shown reaches the
     ''' message box, not the grid.
     ''' </summary>
-    Private Sub DataGridLog_KeyUp(sender As Object, e As KeyEventArgs) Handles DataGridLog.KeyUp, DataGridLog.KeyDown
+    Private Sub DataGridLog_KeyDownOrUp(sender As Object, e As KeyEventArgs) Handles DataGridLog.KeyUp, DataGridLog.KeyDown
         ' reset flags when the key is pressed or released, before or after a deletion
         If e.KeyCode = Keys.Delete Then
             deleteConfirmInProgress = False

@@ -67,7 +67,7 @@ Public Class FilterTests
         Dim grid = principal.DataGridLog
         Dim columna = grid.Columns("QSL STATUS").Index
         Responder(Boton(DialogResult.Yes))
-        Disparar(principal, "dgv_CellMouseDown", grid, New DataGridViewCellMouseEventArgs(columna, 1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
+        Disparar(principal, "DataGridLog_CellMouseDown", grid, New DataGridViewCellMouseEventArgs(columna, 1, 0, 0, New MouseEventArgs(MouseButtons.Right, 1, 0, 0, 0)))
         Assert.Equal({"Log filter"}, Vistos)
         Assert.Equal({"13AT01"}, Visibles())
         Assert.Equal("[QSL STATUS] LIKE '*PENDING*'", CurrentFilter)
