@@ -1,8 +1,5 @@
 Imports System.ComponentModel
 Imports System.IO
-Imports System.Runtime.CompilerServices
-Imports System.Runtime.InteropServices
-Imports System.Text.RegularExpressions
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form
@@ -35,27 +32,21 @@ Partial Public Class MainForm
             CargarImagen(QSL_Rear_Image, AppSettings.DefaultQSLsFolder, rutaQSLBack)
 
             ' ---------------- Label_QSO_Details_QRZ ----------------
-            Dim indicativoQRZ = fila.Cells("QRZ").Value?.ToString()
-            Label_QSO_Details_QRZ.Text = indicativoQRZ
+            Label_QSO_Details_QRZ.Text = fila.Cells("QRZ").Value?.ToString()
 
 
             ' --------------- BANDERA -------------------------
-            Dim rutaFLAGD As String = fila.Cells("DIV").Value?.ToString() & ".png"
-            Dim rutaFLAGC As String = _flagFolder
-            CargarImagen(PictureBox_Flag, rutaFLAGC, rutaFLAGD)
+            CargarImagen(PictureBox_Flag, _flagFolder, fila.Cells("DIV").Value?.ToString() & ".png")
 
             ' ---------------- DIVISION ----------------
-            Dim division = fila.Cells("DIVISION").Value?.ToString()
-            Label_QSO_Details_DIV.Text = division
+            Label_QSO_Details_DIV.Text = fila.Cells("DIVISION").Value?.ToString()
 
             ' ---------------- NOTES ----------------
-            Dim notas = fila.Cells("NOTES").Value?.ToString()
-            Label_QSO_Details_Notes.Text = notas
+            Label_QSO_Details_Notes.Text = fila.Cells("NOTES").Value?.ToString()
 
 
             ' ---------------- DATE-TIME ----------------
-            Dim dataHoraCell1 = fila.Cells("DATE-TIME").Value?.ToString()
-            Label_QSO_Details_Date_Time.Text = dataHoraCell1
+            Label_QSO_Details_Date_Time.Text = fila.Cells("DATE-TIME").Value?.ToString()
 
             ' ---------------- QRG - MODE ----------------
             Dim qrg = fila.Cells("QRG").Value?.ToString()
@@ -266,11 +257,9 @@ Partial Public Class MainForm
             ' Evitar clics en encabezados
             If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
 
-            ' Acceder al DataGridView
-            Dim dgv As DataGridView = DataGridLog
-            Dim fila As DataGridViewRow = dgv.Rows(e.RowIndex)
+            Dim fila As DataGridViewRow = DataGridLog.Rows(e.RowIndex)
             Dim celda As DataGridViewCell = fila.Cells(e.ColumnIndex)
-            Dim nombreColumna As String = dgv.Columns(e.ColumnIndex).Name
+            Dim nombreColumna As String = DataGridLog.Columns(e.ColumnIndex).Name
 
             'Validar registro (VALID)
             If nombreColumna = "VALID" Then
@@ -783,9 +772,8 @@ Partial Public Class MainForm
         ' Ejecutar solo cuando se hace click dentro de una celda (no encabezado)
         If e.RowIndex < 0 OrElse e.ColumnIndex < 0 Then Exit Sub
 
-        Dim dgv = DataGridLog
-        Dim cell = dgv.Rows(e.RowIndex).Cells(e.ColumnIndex)
-        Dim nombreColumna As String = dgv.Columns(e.ColumnIndex).Name
+        Dim cell = DataGridLog.Rows(e.RowIndex).Cells(e.ColumnIndex)
+        Dim nombreColumna As String = DataGridLog.Columns(e.ColumnIndex).Name
 
         ' =====================
         ' Fecha recibido y enviado
@@ -808,7 +796,7 @@ Partial Public Class MainForm
 
                 If respuesta = DialogResult.Yes Then
                     cell.Value = ""
-                    dgv.EndEdit()
+                    DataGridLog.EndEdit()
                 End If
             End If
 

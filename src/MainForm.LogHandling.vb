@@ -1,6 +1,5 @@
 Imports System.Globalization
 Imports System.IO
-Imports System.Text
 
 Partial Public Class MainForm
     Inherits System.Windows.Forms.Form

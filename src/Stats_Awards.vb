@@ -165,8 +165,8 @@ Module Stats_Awards
                 If total > 0 Then
                     ' For example, 12 worked of 40 gives "30.0 %". The format follows the current
                     ' culture, so the decimal mark can be a comma.
-                    rowWorkedPercent(cont) = ((CDbl(worked) / CDbl(total)) * 100).ToString("0.0") & " %"
-                    rowConfirmedPercent(cont) = ((CDbl(confirmed) / CDbl(total)) * 100).ToString("0.0") & " %"
+                    rowWorkedPercent(cont) = ((worked / total) * 100).ToString("0.0") & " %"
+                    rowConfirmedPercent(cont) = ((confirmed / total) * 100).ToString("0.0") & " %"
                 Else
                     rowWorkedPercent(cont) = "0.0 %"
                     rowConfirmedPercent(cont) = "0.0 %"
@@ -188,8 +188,8 @@ Module Stats_Awards
             rowNoWorked("TOTAL") = totalNoWorked.ToString
 
             If totalAll > 0 Then
-                rowWorkedPercent("TOTAL") = ((CDbl(totalWorked) / CDbl(totalAll)) * 100).ToString("0.0") & " %"
-                rowConfirmedPercent("TOTAL") = ((CDbl(totalConfirmed) / CDbl(totalAll)) * 100).ToString("0.0") & " %"
+                rowWorkedPercent("TOTAL") = ((totalWorked / totalAll) * 100).ToString("0.0") & " %"
+                rowConfirmedPercent("TOTAL") = ((totalConfirmed / totalAll) * 100).ToString("0.0") & " %"
             Else
                 rowWorkedPercent("TOTAL") = "0.0 %"
                 rowConfirmedPercent("TOTAL") = "0.0 %"
@@ -281,8 +281,6 @@ Module Stats_Awards
             End If
 
             ' Recorrer log y marcar Worked / Confirmed por divisiones
-            Dim totalLogRows As Integer = dtLog.Rows.Count
-
             For Each rowLog As DataRow In dtLog.Rows
                 If rowLog.RowState = DataRowState.Deleted Then Continue For
 
@@ -426,39 +424,37 @@ Module Stats_Awards
 
     Private Sub ConfigurarGridResumen(dgv As DataGridView)
         Try
-            Dim g = dgv
+            dgv.ReadOnly = True
+            dgv.AllowUserToAddRows = False
+            dgv.AllowUserToDeleteRows = False
+            dgv.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            dgv.MultiSelect = False
+            dgv.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+            dgv.RowHeadersWidth = 25
 
-            g.ReadOnly = True
-            g.AllowUserToAddRows = False
-            g.AllowUserToDeleteRows = False
-            g.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-            g.MultiSelect = False
-            g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
-            g.RowHeadersWidth = 25
-
-            g.ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
+            dgv.ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
 
             ' Todas las columnas centradas en encabezado y contenido
-            For Each col As DataGridViewColumn In g.Columns
+            For Each col As DataGridViewColumn In dgv.Columns
                 col.DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
                 col.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             Next
 
             ' Primera columna a la izquierda y fija
-            If g.Columns.Contains("Metric") Then
-                g.Columns("Metric").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
+            If dgv.Columns.Contains("Metric") Then
+                dgv.Columns("Metric").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleLeft
                 ' The frozen Metric column stays visible while scrolling across the continent
                 ' columns.
-                g.Columns("Metric").Frozen = True
+                dgv.Columns("Metric").Frozen = True
             End If
 
-            If g.Columns.Contains("TOTAL") Then
-                g.Columns("TOTAL").DefaultCellStyle.BackColor = Color.FromArgb(230, 240, 255)
+            If dgv.Columns.Contains("TOTAL") Then
+                dgv.Columns("TOTAL").DefaultCellStyle.BackColor = Color.FromArgb(230, 240, 255)
             End If
 
             ' Row colouring is keyed on the upper-cased Metric text, so it must follow the labels
             ' set when the summary is built.
-            For Each row As DataGridViewRow In g.Rows
+            For Each row As DataGridViewRow In dgv.Rows
                 If row.IsNewRow Then Continue For
 
                 Dim metric As String = (If(row.Cells("Metric").Value, "")).ToString.Trim.ToUpperInvariant
@@ -473,8 +469,8 @@ Module Stats_Awards
                 col.SortMode = DataGridViewColumnSortMode.NotSortable
             Next
 
-            g.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
-            g.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
+            dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            dgv.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
         Catch
         End Try
     End Sub
@@ -485,66 +481,64 @@ Module Stats_Awards
     ''' </summary>
     Private Sub ConfigurarGridDetalle(dgv As DataGridView)
         Try
-            Dim g = dgv
+            dgv.ReadOnly = True
+            dgv.AllowUserToAddRows = False
+            dgv.AllowUserToDeleteRows = False
+            dgv.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+            dgv.MultiSelect = False
+            dgv.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
+            dgv.RowHeadersWidth = 25
 
-            g.ReadOnly = True
-            g.AllowUserToAddRows = False
-            g.AllowUserToDeleteRows = False
-            g.SelectionMode = DataGridViewSelectionMode.FullRowSelect
-            g.MultiSelect = False
-            g.AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.AllCells
-            g.RowHeadersWidth = 25
-
-            g.ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
+            dgv.ColumnHeadersDefaultCellStyle.WrapMode = DataGridViewTriState.False
 
             ' Todas las cabeceras centradas
-            For Each col As DataGridViewColumn In g.Columns
+            For Each col As DataGridViewColumn In dgv.Columns
                 col.HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
             Next
 
             ' Columnas de datos centradas
-            If g.Columns.Contains("Div") Then
-                g.Columns("Div").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                g.Columns("Div").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                g.Columns("Div").Width = 55
+            If dgv.Columns.Contains("Div") Then
+                dgv.Columns("Div").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgv.Columns("Div").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgv.Columns("Div").Width = 55
             End If
 
-            If g.Columns.Contains("IOTA") Then
-                g.Columns("IOTA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
-                g.Columns("IOTA").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
-                g.Columns("IOTA").Width = 75
+            If dgv.Columns.Contains("IOTA") Then
+                dgv.Columns("IOTA").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgv.Columns("IOTA").HeaderCell.Style.Alignment = DataGridViewContentAlignment.MiddleCenter
+                dgv.Columns("IOTA").Width = 75
             End If
 
-            If g.Columns.Contains("Cont") Then
-                g.Columns("Cont").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("Cont") Then
+                dgv.Columns("Cont").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("WKD") Then
-                g.Columns("WKD").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("WKD") Then
+                dgv.Columns("WKD").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("CNF") Then
-                g.Columns("CNF").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("CNF") Then
+                dgv.Columns("CNF").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("WKD date") Then
-                g.Columns("WKD date").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("WKD date") Then
+                dgv.Columns("WKD date").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("WKD QRZ") Then
-                g.Columns("WKD QRZ").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("WKD QRZ") Then
+                dgv.Columns("WKD QRZ").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("CNF date") Then
-                g.Columns("CNF date").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("CNF date") Then
+                dgv.Columns("CNF date").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            If g.Columns.Contains("CNF QRZ") Then
-                g.Columns("CNF QRZ").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
+            If dgv.Columns.Contains("CNF QRZ") Then
+                dgv.Columns("CNF QRZ").DefaultCellStyle.Alignment = DataGridViewContentAlignment.MiddleCenter
             End If
 
-            g.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
-            g.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
+            dgv.AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+            dgv.AutoResizeRows(DataGridViewAutoSizeRowsMode.AllCells)
 
         Catch
         End Try
@@ -757,8 +751,8 @@ Module Stats_Awards
                 rowNoWorked(cont) = noWorked.ToString
 
                 If total > 0 Then
-                    rowWorkedPercent(cont) = ((CDbl(worked) / CDbl(total)) * 100).ToString("0.0") & " %"
-                    rowConfirmedPercent(cont) = ((CDbl(confirmed) / CDbl(total)) * 100).ToString("0.0") & " %"
+                    rowWorkedPercent(cont) = ((worked / total) * 100).ToString("0.0") & " %"
+                    rowConfirmedPercent(cont) = ((confirmed / total) * 100).ToString("0.0") & " %"
                 Else
                     rowWorkedPercent(cont) = "0.0 %"
                     rowConfirmedPercent(cont) = "0.0 %"
@@ -778,8 +772,8 @@ Module Stats_Awards
             rowNoWorked("TOTAL") = totalNoWorked.ToString
 
             If totalAll > 0 Then
-                rowWorkedPercent("TOTAL") = ((CDbl(totalWorked) / CDbl(totalAll)) * 100).ToString("0.0") & " %"
-                rowConfirmedPercent("TOTAL") = ((CDbl(totalConfirmed) / CDbl(totalAll)) * 100).ToString("0.0") & " %"
+                rowWorkedPercent("TOTAL") = ((totalWorked / totalAll) * 100).ToString("0.0") & " %"
+                rowConfirmedPercent("TOTAL") = ((totalConfirmed / totalAll) * 100).ToString("0.0") & " %"
             Else
                 rowWorkedPercent("TOTAL") = "0.0 %"
                 rowConfirmedPercent("TOTAL") = "0.0 %"
