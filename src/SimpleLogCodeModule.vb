@@ -346,8 +346,8 @@ Public Module SimpleLogCodeModule
     End Sub
 
     ''' <summary>
-    ''' Marks each division worked and confirmed from the VALID rows, with the rules of
-    ''' CrearDetalleDivisiones: DIV or else the call's number; CONFIRMED status confirms.
+    ''' Marks each division worked and confirmed as the Awards window's division detail does, from
+    ''' the same CrearDetalleDivisiones over all QSL types.
     ''' </summary>
     Public Sub ActualizarEstadisticasDivisionesDesdeDataTable(dt As DataTable)
         For Each div In DivisionStatsIndex.Values
@@ -355,37 +355,11 @@ Public Module SimpleLogCodeModule
             div.Confirmed = "" : div.Confirmed_Date = "" : div.Confirmed_Call = ""
         Next
 
-        Dim idxValid As Integer = GetColumnIndex(dt, "VALID")
-        Dim idxQRZ As Integer = GetColumnIndex(dt, "QRZ")
-        If idxValid < 0 OrElse idxQRZ < 0 Then Exit Sub
-        Dim idxDiv As Integer = GetColumnIndex(dt, "DIV")
-        Dim idxDateTime As Integer = GetColumnIndex(dt, "DATE-TIME")
-        Dim idxQSLStatus As Integer = GetColumnIndex(dt, "QSL STATUS")
-        Dim idxQSLRxDate As Integer = GetColumnIndex(dt, "QSL RX DATE")
-
-        For Each fila As DataRow In dt.Rows
-            If fila.RowState = DataRowState.Deleted Then Continue For
-            If GetDataRowString(fila, idxValid).Trim.ToUpperInvariant <> "YES" Then Continue For
-            Dim qrz As String = GetDataRowString(fila, idxQRZ).Trim.ToUpperInvariant
-            If qrz = "" Then Continue For
-
-            Dim numero As Integer = 0
-            Integer.TryParse(GetDataRowString(fila, idxDiv), numero)
-            If numero <= 0 Then numero = GetDivisionFromQRZ(qrz)
-
+        For Each fila As DataRow In CrearDetalleDivisiones(dt, "All QSLs").Rows
             Dim div As Division = Nothing
-            If Not DivisionStatsIndex.TryGetValue(numero, div) Then Continue For
-
-            If div.Worked <> "YES" Then
-                div.Worked = "YES"
-                div.Worked_Date = GetDataRowString(fila, idxDateTime)
-                div.Worked_Call = qrz
-            End If
-            If div.Confirmed <> "YES" AndAlso GetDataRowString(fila, idxQSLStatus).Trim.ToUpperInvariant = "CONFIRMED" Then
-                div.Confirmed = "YES"
-                div.Confirmed_Date = GetDataRowString(fila, idxQSLRxDate)
-                div.Confirmed_Call = qrz
-            End If
+            If Not DivisionStatsIndex.TryGetValue(CInt(fila("Div")), div) Then Continue For
+            div.Worked = fila("WKD").ToString() : div.Worked_Date = fila("WKD date").ToString() : div.Worked_Call = fila("WKD QRZ").ToString()
+            div.Confirmed = fila("CNF").ToString() : div.Confirmed_Date = fila("CNF date").ToString() : div.Confirmed_Call = fila("CNF QRZ").ToString()
         Next
     End Sub
 

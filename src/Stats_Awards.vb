@@ -216,7 +216,7 @@ Module Stats_Awards
     ''' Builds one row per known division, then marks rows worked and confirmed from qualifying log
     ''' rows. Every known division is listed, so unworked ones still count as NO Worked.
     ''' </summary>
-    Private Function CrearDetalleDivisiones(dtLog As DataTable, filtroQSLType As String) As DataTable
+    Friend Function CrearDetalleDivisiones(dtLog As DataTable, filtroQSLType As String) As DataTable
         Dim dtDetail As New DataTable
 
         Try
